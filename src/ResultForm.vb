@@ -81,13 +81,13 @@ Partial Public Class ResultForm
                                         ' first line shows at 48 and is followed by an 80 gap;
                                         ' later lines use 12 pt (36) and a 60 gap.
                                         posY = 3200
-                                        textObjects(0) = FPDFPageObj_NewTextObj(pdfPage, "Arial", 16)
+                                        textObjects(0) = FPDFPageObj_NewTextObj(pdfDocument, "Arial", 16)
                                         FPDFText_SetText(textObjects(0), Me._pageTexts(0))
                                         FPDFPageObj_Transform(textObjects(0), 3.0R, 0.0R, 0.0R, 3.0R, 260.0R, posY)
                                         posY = posY - 80
 
                                     Else
-                                        textObjects(ix1) = FPDFPageObj_NewTextObj(pdfPage, "Arial", 12)
+                                        textObjects(ix1) = FPDFPageObj_NewTextObj(pdfDocument, "Arial", 12)
                                         FPDFText_SetText(textObjects(ix1), Me._pageTexts(ix1))
                                         FPDFPageObj_Transform(textObjects(ix1), 3.0R, 0.0R, 0.0R, 3.0R, 260.0R, posY)
                                         posY = posY - 60

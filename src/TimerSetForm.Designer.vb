@@ -130,6 +130,7 @@ Partial Class TimerSetForm
         Me.Controls.Add(Me.GroupBoxTimerMode)
         Me.Controls.Add(Me.LabelTitleTimerSet)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.MaximumSize = New System.Drawing.Size(308, 233)
         Me.MinimizeBox = False

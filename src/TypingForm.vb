@@ -271,6 +271,7 @@ Public Class TypingForm
                 Me._settings.InputPath = ""
                 Me._settings.LimitMinutes = 10
                 Me._settings.UseStopwatch = True
+                Me.LabelTime.Text = TextStopwatchMode
                 Me._settings.AlphaLow = False
                 Me._settings.Hankaku = False
             End If

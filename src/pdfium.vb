@@ -47,7 +47,7 @@ Public Class PdfiumNative
 Public Delegate Function WriteBlockCallback(ByVal pThis As IntPtr, ByVal pData As IntPtr, ByVal size As UInteger) As Integer
 
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDF_SaveAsCopy", CallingConvention:=CallingConvention.Cdecl)>
-    Friend Shared Function FPDF_SaveAsCopy(document As IntPtr, <MarshalAs(UnmanagedType.Struct)> fileWrite As FileWriteInfo, <MarshalAs(UnmanagedType.I4)> flags As SaveFlags) As Boolean
+    Friend Shared Function FPDF_SaveAsCopy(document As IntPtr, <MarshalAs(UnmanagedType.Struct)> ByRef fileWrite As FileWriteInfo, <MarshalAs(UnmanagedType.I4)> flags As SaveFlags) As Boolean
     End Function
     ''' <summary>
     ''' FlagThree is FlagOne Or FlagTwo: &amp;H1 Or &amp;H2 = &amp;H3.
@@ -68,7 +68,7 @@ Public Delegate Function WriteBlockCallback(ByVal pThis As IntPtr, ByVal pData A
     Friend Shared Sub FPDFPage_InsertObject(page As IntPtr, pageObject As IntPtr) 'void
     End Sub
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDFPageObj_NewTextObj", CallingConvention:=CallingConvention.Cdecl)>
-    Friend Shared Function FPDFPageObj_NewTextObj(page As IntPtr, font As String, fontSize As Single) As IntPtr '(FPDF_PAGEOBJECT)
+    Friend Shared Function FPDFPageObj_NewTextObj(document As IntPtr, font As String, fontSize As Single) As IntPtr '(FPDF_PAGEOBJECT)
     End Function
     ''' <summary>
     ''' Unicode with LPWStr passes the .NET UTF-16 string unconverted and null-terminated.
