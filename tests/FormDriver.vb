@@ -12,7 +12,7 @@ Friend Class FormDriver
     Private ReadOnly _timer As New Timer With {.Interval = 50}
     Private _current As Form
     Private _since As Date
-    Friend Failure As Exception
+    Private _failure As Exception
 
     Friend Sub New(ParamArray actions As Action(Of Form)())
         For Each action In actions
@@ -47,14 +47,14 @@ Friend Class FormDriver
     End Sub
 
     Private Sub Fail(window As Form, ex As Exception)
-        If Failure Is Nothing Then Failure = ex
+        If _failure Is Nothing Then _failure = ex
         window.Close()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         _timer.Dispose()
-        If _actions.Count > 0 AndAlso Failure Is Nothing Then Failure = New InvalidOperationException(_actions.Count & " expected window(s) did not come")
-        If Failure IsNot Nothing Then Throw New Exception("A window went wrong: " & Failure.Message, Failure)
+        If _actions.Count > 0 AndAlso _failure Is Nothing Then _failure = New InvalidOperationException(_actions.Count & " expected window(s) did not come")
+        If _failure IsNot Nothing Then Throw New Exception("A window went wrong: " & _failure.Message, _failure)
     End Sub
 
     ''' <summary>The main window, shown and loaded, by default with no INI file left from an earlier test.</summary>
@@ -153,10 +153,17 @@ Friend Class FormDriver
         Return condition()
     End Function
 
-    Friend Shared Function WriteFile(name As String, bytes As Byte()) As String
+    ''' <summary>A path in the tests' own temporary folder, with no file left there from an earlier run.</summary>
+    Friend Shared Function TestFile(name As String) As String
         Dim folder = Path.Combine(Path.GetTempPath(), "AppPdfiumTests")
         Directory.CreateDirectory(folder)
         Dim filePath = Path.Combine(folder, name)
+        File.Delete(filePath)
+        Return filePath
+    End Function
+
+    Friend Shared Function WriteFile(name As String, bytes As Byte()) As String
+        Dim filePath = TestFile(name)
         File.WriteAllBytes(filePath, bytes)
         Return filePath
     End Function

@@ -5,8 +5,7 @@ Public Class ResultSaveTests
     ''' through its save dialog with the given filter (1 PDF, 2 TXT). Returns the saved file.
     ''' </summary>
     Private Shared Function RunAndSave(fileName As String, filterIndex As Integer, waitMilliseconds As Integer) As String
-        Dim savePath = Path.Combine(Path.GetTempPath(), "AppPdfiumTests", fileName)
-        File.Delete(savePath)
+        Dim savePath = FormDriver.TestFile(fileName)
         Dim form = FormDriver.OpenTypingForm()
         Try
             FormDriver.CallPrivate(form, "LoadInputFile", FormDriver.WriteText("save.txt", "abcdef"))

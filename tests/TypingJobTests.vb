@@ -117,7 +117,7 @@ Public Class TypingJobTests
             FormDriver.Enter(form, "x")
             Assert.Equal("：1（スキップ：0）", form.LabelMissCnt.Text)
             Assert.Equal("cdef", form.LabelInputText.Text)
-            Press(form)
+            FormDriver.Press(form.TextBoxInputText, Keys.Enter)
             Assert.Equal("：1（スキップ：1）", form.LabelMissCnt.Text)
             Assert.Equal("def", form.LabelInputText.Text)
             ' An empty Enter skips one.
@@ -136,11 +136,6 @@ Public Class TypingJobTests
         Finally
             form.Close()
         End Try
-    End Sub
-
-    ' Enter with what the input box still holds.
-    Private Shared Sub Press(form As TypingForm)
-        FormDriver.Press(form.TextBoxInputText, Keys.Enter)
     End Sub
 
     <Fact>
