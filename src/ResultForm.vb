@@ -21,6 +21,7 @@ Partial Public Class ResultForm
         ' A multiline TextBox does not select all on Ctrl+A by itself.
         If (e.KeyCode = Keys.A) And (e.Control = True) Then
             TextBoxResult.SelectAll()
+            e.SuppressKeyPress = True
 
         End If
     End Sub

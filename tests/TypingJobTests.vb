@@ -173,8 +173,9 @@ Public Class TypingJobTests
                     Dim resultForm = DirectCast(dialog, ResultForm)
                     Dim box = resultForm.TextBoxResult
                     Dim before = box.SelectedText
-                    FormDriver.CallPrivate(box, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.A))
-                    selected = before = "" AndAlso box.SelectedText = box.Text AndAlso box.Text.Contains("入力文字数：2文字")
+                    Dim keyPress = New KeyEventArgs(Keys.Control Or Keys.A)
+                    FormDriver.CallPrivate(box, "OnKeyDown", keyPress)
+                    selected = before = "" AndAlso box.SelectedText = box.Text AndAlso box.Text.Contains("入力文字数：2文字") AndAlso keyPress.SuppressKeyPress
                     resultForm.ButtonResult.PerformClick()
                 End Sub)
                 form.ButtonCancel.PerformClick()
