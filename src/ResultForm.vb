@@ -65,7 +65,7 @@ Partial Public Class ResultForm
                             Try
                                 FPDF_InitLibrary() ' PDFを使用するために初期化する
                                 pdfDocument = FPDF_CreateNewDocument() ' 新しいドキュメントを作成する
-                                If IsNothing(pdfDocument) Then
+                                If pdfDocument = IntPtr.Zero Then
                                     FPDF_DestroyLibrary()
                                     Throw New ApplicationException("PDFの生成に失敗しました。")
                                 End If
@@ -109,9 +109,11 @@ Partial Public Class ResultForm
                             Catch ae As ApplicationException
                                 MessageBox.Show(Me, ae.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                             Catch oe As Exception
+                                MessageBox.Show(Me, oe.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                             Finally
-                                ' The document is closed and the library released on every path,
-                                ' including after a successful save.
+                                ' The page and the document are closed and the library released on
+                                ' every path, including after a successful save.
+                                FPDF_ClosePage(pdfPage)
                                 FPDF_CloseDocument(pdfDocument)
                                 FPDF_DestroyLibrary()
                             End Try
@@ -140,6 +142,7 @@ Partial Public Class ResultForm
         Catch ae As ApplicationException
             MessageBox.Show(Me, ae.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
         Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
         End Try
     End Sub
 
@@ -148,6 +151,7 @@ Partial Public Class ResultForm
 
         Try
             _writeInfo = New FileWriteInfo
+            _writeFailed = False
             ' PDFium's file-write structure expects version 1.
             _writeInfo.Version = 1
             _writeInfo.Handle = System.Runtime.InteropServices.Marshal.GetFunctionPointerForDelegate(_writeBlockCallback)
@@ -155,7 +159,9 @@ Partial Public Class ResultForm
             ' normal attributes, so an existing file is truncated after the overwrite prompt.
             _writeInfo.Context = CreateFileW(fileName, &HC0000000UI, 3UI, IntPtr.Zero, 2UI, 128UI, IntPtr.Zero)
 
-            result = FPDF_SaveAsCopy(document, _writeInfo, flags)
+            ' PDFium writes its last buffered block as the save ends and drops that block's
+            ' result, so a failed write is also remembered by WriteBlock.
+            result = FPDF_SaveAsCopy(document, _writeInfo, flags) And Not _writeFailed
 
         Catch ex As Exception
         Finally
@@ -174,7 +180,7 @@ Partial Public Class ResultForm
 
     ''' <summary>
     ''' PDFium calls this for each block of the saved file. It returns the block size after writing,
-    ''' or 0 when the block is empty.
+    ''' or 0 when the block is empty or the write fails, which makes the save fail.
     ''' </summary>
     Friend Function WriteBlock(self As IntPtr, data As IntPtr, size As UInt32) As Integer
         Dim written As UInt32
@@ -191,9 +197,11 @@ Partial Public Class ResultForm
             ' The native block is copied into a managed array because WriteFile here takes a
             ' Byte().
             System.Runtime.InteropServices.Marshal.Copy(data, buffer, 0, CInt(size))
-            WriteFile(_writeInfo.Context, buffer, CUInt(buffer.Length), written, IntPtr.Zero)
-
-            result = CInt(size)
+            If WriteFile(_writeInfo.Context, buffer, CUInt(buffer.Length), written, IntPtr.Zero) Then
+                result = CInt(size)
+            Else
+                _writeFailed = True
+            End If
 
         Catch ex As Exception
 
@@ -225,6 +233,7 @@ Partial Public Class ResultForm
     Private ReadOnly _writeBlockCallback As New WriteBlockCallback(AddressOf WriteBlock)
 
     Private _writeInfo As FileWriteInfo
+    Private _writeFailed As Boolean
 
     ''' <summary>
     ''' Index 0 is drawn as the larger first line.

@@ -18,9 +18,9 @@ Public Class TimerSetForm
         If Not String.IsNullOrEmpty(TextBoxTimer.Text) AndAlso IsNumeric(TextBoxTimer.Text) Then
             ' Setting Text raises TextChanged again, but 10 and 59 are already in range, so the
             ' second pass stops. Example: "75" becomes 59, "0" becomes 10.
-            If Integer.Parse(TextBoxTimer.Text) <= 0 Then
+            If CDbl(TextBoxTimer.Text) <= 0 Then
                 TextBoxTimer.Text = 10
-            ElseIf Integer.Parse(TextBoxTimer.Text) >= 60 Then
+            ElseIf CDbl(TextBoxTimer.Text) >= 60 Then
                 TextBoxTimer.Text = 59
             End If
         End If

@@ -335,6 +335,7 @@ Public Class TypingForm
                 Else
                     Me._targetText = Me._sourceText
                 End If
+                Me.SetLineLength(Me.IsSingleByteText(Me._targetText))
             End If
 
         Catch ex As Exception
@@ -589,19 +590,19 @@ Public Class TypingForm
                     ' second.
                     resultText += "文字／分：" &
                        (Math.Round(((Me._typedCount - Me._skippedCount) /
-                        (measured.Minute * 60 + measured.Second +
+                        (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
                          measured.Millisecond / 1000)) * 60 * 100) / 100).ToString() &
                        vbCrLf &
                         "文字／秒：" &
                        (Math.Round(((Me._typedCount - Me._skippedCount) /
-                        (measured.Minute * 60 + measured.Second +
+                        (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
                          measured.Millisecond / 1000)) * 100) / 100).ToString() &
                        vbCrLf
                 Else
-                    If Me._settings.UseStopwatch = False And Me._isFinished = True Then
+                    If Me._settings.UseStopwatch = False And (Me._isFinished = True Or measured.Minute = 0) Then
                         ' In timer mode a text finished within the same whole minute as the
-                        ' limit is divided by whole minutes only. A text finished earlier uses
-                        ' the exact time.
+                        ' limit is divided by whole minutes only. A text finished earlier, or a
+                        ' run that ends before its first whole minute, uses the exact time.
                         If (Me._elapsedTime.Hour * 60 + Me._elapsedTime.Minute) =
                             Me._settings.LimitMinutes Then
                             resultText += "計測時間：" & Me._elapsedTime.ToString("mm分").ToString() & vbCrLf
@@ -628,9 +629,9 @@ Public Class TypingForm
                         End If
                     Else
                         ' Timer mode without finishing the text, whether time ran out or the
-                        ' run was cancelled, always uses whole minutes. Example: limit 10 and
-                        ' 600 characters gives 600/600 = 60.00 per minute and 1.00 per second.
-                        ' Seconds past the last whole minute are dropped.
+                        ' run was cancelled after a whole minute, uses whole minutes. Example:
+                        ' limit 10 and 600 characters gives 600/600 = 60.00 per minute and 1.00
+                        ' per second. Seconds past the last whole minute are dropped.
                         resultText += "計測時間：" & Me._elapsedTime.ToString("mm分").ToString() & vbCrLf
                         resultText += "文字／分：" &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
@@ -683,14 +684,14 @@ Public Class TypingForm
                         Me._elapsedTime.ToString("ss") & "." & Me._elapsedTime.ToString("fff")
                     Me._resultForm._pageTexts(13) = "Characters per Minute : " &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
-                            (measured.Minute * 60 + measured.Second +
+                            (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
                              measured.Millisecond / 1000)) * 60 * 100) / 100).ToString()
                     Me._resultForm._pageTexts(14) = "Characters per Second : " &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
-                            (measured.Minute * 60 + measured.Second +
+                            (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
                              measured.Millisecond / 1000)) * 100) / 100).ToString()
                 Else
-                    If Me._settings.UseStopwatch = False And Me._isFinished = True Then
+                    If Me._settings.UseStopwatch = False And (Me._isFinished = True Or measured.Minute = 0) Then
                         If (Me._elapsedTime.Hour * 60 + Me._elapsedTime.Minute) =
                             Me._settings.LimitMinutes Then
                             Me._resultForm._pageTexts(12) =
@@ -761,7 +762,7 @@ Public Class TypingForm
                     ' of 0 or below, falls back to stopwatch mode with 10 minutes, and 60 or
                     ' more becomes 59.
                     If String.IsNullOrEmpty(Me._timerSetForm.TextBoxTimer.Text) = False And IsNumeric(Me._timerSetForm.TextBoxTimer.Text) Then
-                        Me._settings.LimitMinutes = Integer.Parse(Me._timerSetForm.TextBoxTimer.Text)
+                        Me._settings.LimitMinutes = CInt(Me._timerSetForm.TextBoxTimer.Text)
                         Me.LabelTime.Text = TextTimerMode
                         If Me._settings.LimitMinutes <= 0 Then
                             Me._settings.UseStopwatch = True
@@ -1146,17 +1147,20 @@ Public Class TypingForm
     'ファイルハッシュ値
     Private Function ComputeFileHash(ByVal filePath As String) As String
         ' Returns the MD5 of the raw file bytes as 32 lowercase hex characters. If the file
-        ' can no longer be opened, the exception ends ResultForm_Shown before the result text
-        ' is set.
+        ' can no longer be opened, it returns an empty string so the result is still shown.
         Dim sb As New StringBuilder()
-        Using fs As New FileStream(filePath, FileMode.Open, FileAccess.Read, FileShare.Read)
-            Using md5 As New MD5CryptoServiceProvider()
-                Dim hash As Byte() = md5.ComputeHash(fs)
-                For Each b As Byte In hash
-                    sb.Append(b.ToString("x2"))
-                Next
+        Try
+            Using fs As New FileStream(filePath, FileMode.Open, FileAccess.Read, FileShare.Read)
+                Using md5 As New MD5CryptoServiceProvider()
+                    Dim hash As Byte() = md5.ComputeHash(fs)
+                    For Each b As Byte In hash
+                        sb.Append(b.ToString("x2"))
+                    Next
+                End Using
             End Using
-        End Using
+        Catch ex As Exception
+
+        End Try
         Return sb.ToString()
     End Function
 
@@ -1208,11 +1212,13 @@ Public Class TypingForm
                                 ' and the UTF-16 score is 0 is taken as UTF8. Example: pure
                                 ' ASCII scores 50 in each ratio test, and its high bytes of 32
                                 ' to 126 drive the UTF-16 score to 0, so it is read as UTF8.
+                                ' Otherwise the highest score wins, and UTF8 wins a tie with SJIS
+                                ' or JIS, so ASCII with a "+", lower only as UTF-7, is UTF8 too.
                                 If sjis = sjis And uni = 0 And sjis = jis And sjis = utf7 And sjis = utf8 And sjis = euc Then
                                     result = "UTF8"
-                                ElseIf sjis >= sjis And sjis >= uni And sjis >= jis And sjis >= utf7 And sjis >= utf8 And sjis >= euc Then
+                                ElseIf sjis >= sjis And sjis >= uni And sjis >= jis And sjis >= utf7 And sjis > utf8 And sjis >= euc Then
                                     result = "SJIS"
-                                ElseIf jis >= sjis And jis >= uni And jis >= jis And jis >= utf7 And jis >= utf8 And jis >= euc Then
+                                ElseIf jis >= sjis And jis >= uni And jis >= jis And jis >= utf7 And jis > utf8 And jis >= euc Then
                                     result = "JIS"
                                 ElseIf utf7 >= sjis And utf7 >= uni And utf7 >= jis And utf7 >= utf7 And utf7 >= utf8 And utf7 >= euc Then
                                     result = "UTF7"
@@ -1276,9 +1282,9 @@ Public Class TypingForm
         For i = 0 To last
             If bytes(i) = 27 Then
                 If i <= UBound(bytes, 1) - 2 Then
-                    ' Because quickMatch is always True here, an ESC followed by byte 40 or
-                    ' 36, with at least two bytes after the ESC, returns MatchScore at once.
-                    If bytes(i + 1) = 40 And bytes(i + 1) <= 66 Then
+                    ' Because quickMatch is always True here, an ESC followed by one of the
+                    ' escape pairs "(B", "(J", "(I", "$@", "$B" or "$D" returns MatchScore at once.
+                    If bytes(i + 1) = 40 And bytes(i + 2) = 66 Then
                         mode = EscapeKind.AsciiMode
                         score += 6
                         i += 2
@@ -1286,7 +1292,7 @@ Public Class TypingForm
                             Return MatchScore
                         End If
                     End If
-                    If bytes(i + 1) = 40 And bytes(i + 1) <= 74 Then
+                    If bytes(i + 1) = 40 And bytes(i + 2) = 74 Then
                         mode = EscapeKind.RomanMode
                         score += 6
                         i += 2
@@ -1294,7 +1300,7 @@ Public Class TypingForm
                             Return MatchScore
                         End If
                     End If
-                    If bytes(i + 1) = 40 And bytes(i + 1) <= 73 Then
+                    If bytes(i + 1) = 40 And bytes(i + 2) = 73 Then
                         mode = EscapeKind.KatakanaMode
                         score += 6
                         i += 2
@@ -1302,7 +1308,7 @@ Public Class TypingForm
                             Return MatchScore
                         End If
                     End If
-                    If bytes(i + 1) = 36 And bytes(i + 1) <= 64 Then
+                    If bytes(i + 1) = 36 And bytes(i + 2) = 64 Then
                         mode = EscapeKind.Jis78Mode
                         score += 6
                         i += 2
@@ -1310,7 +1316,7 @@ Public Class TypingForm
                             Return MatchScore
                         End If
                     End If
-                    If bytes(i + 1) = 36 And bytes(i + 1) <= 66 Then
+                    If bytes(i + 1) = 36 And bytes(i + 2) = 66 Then
                         mode = EscapeKind.Jis83Mode
                         score += 6
                         i += 2
@@ -1318,7 +1324,7 @@ Public Class TypingForm
                             Return MatchScore
                         End If
                     End If
-                    If bytes(i + 1) = 36 And bytes(i + 1) <= 68 Then
+                    If bytes(i + 1) = 36 And bytes(i + 2) = 68 Then
                         mode = EscapeKind.Jis90Mode
                         score += 6
                         i += 2

@@ -62,7 +62,7 @@ Public Delegate Function WriteBlockCallback(ByVal pThis As IntPtr, ByVal pData A
     Friend Shared Sub FPDF_CloseDocument(document As IntPtr) 'void
     End Sub
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDFPageObj_CreateTextObj", CallingConvention:=CallingConvention.Cdecl)>
-    Friend Shared Function FPDFPageObj_CreateTextObj(document As IntPtr, font As IntPtr, fontSize As Double) As IntPtr '(FPDF_PAGEOBJECT)
+    Friend Shared Function FPDFPageObj_CreateTextObj(document As IntPtr, font As IntPtr, fontSize As Single) As IntPtr '(FPDF_PAGEOBJECT)
     End Function
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDFPage_InsertObject", CallingConvention:=CallingConvention.Cdecl)>
     Friend Shared Sub FPDFPage_InsertObject(page As IntPtr, pageObject As IntPtr) 'void

@@ -58,4 +58,33 @@ Public Class ResultSaveTests
         Assert.Contains("入力文字数：6文字" & vbCrLf, text)
     End Sub
 
+    ' A save that fails says so: a PDF or a text written to a full disk, and a PDF with no page texts.
+    <Theory>
+    <InlineData("full.pdf", 1, True)>
+    <InlineData("full.txt", 2, True)>
+    <InlineData("notexts.pdf", 1, False)>
+    Public Sub FailedSaveShowsAMessage(fileName As String, filterIndex As Integer, fullDisk As Boolean)
+        Dim savePath = FormDriver.TestFile(fileName)
+        Dim caption As String = Nothing
+        Dim answers As New List(Of Action(Of Form)) From {
+            Sub(dialog) DirectCast(dialog, ResultForm).ButtonResultSave.PerformClick(),
+            Sub(dialog) FormDriver.ChooseFile(dialog, savePath, filterIndex)}
+        If fullDisk Then
+            Diagnostics.Process.Start("ln", "-s /dev/full """ & savePath & """").WaitForExit()
+            answers.Add(Sub(overwrite) overwrite.DialogResult = DialogResult.OK)
+        End If
+        answers.Add(Sub(box)
+                        caption = box.Text
+                        box.DialogResult = DialogResult.OK
+                    End Sub)
+        answers.Add(Sub(dialog) DirectCast(dialog, ResultForm).ButtonResult.PerformClick())
+        Using resultForm As New ResultForm With {._pageTexts = If(fullDisk, {"<Display of Results>"}, Nothing)}
+            resultForm.TextBoxResult.Text = "【結果表示】"
+            Using New FormDriver(answers.ToArray())
+                resultForm.ShowDialog()
+            End Using
+        End Using
+        Assert.Equal(FormDriver.ProductName, caption)
+    End Sub
+
 End Class

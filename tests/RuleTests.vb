@@ -8,6 +8,7 @@ Public Class RuleTests
             Assert.Equal("UTF8", form.DetectEncoding(New Byte() {&HEF, &HBB, &HBF, &H41}))
             Assert.Equal("SJIS", form.DetectEncoding(Encoding.GetEncoding(932).GetBytes("日本語の文章です。")))
             Assert.Equal("UTF8", form.DetectEncoding(Encoding.ASCII.GetBytes("plain text")))
+            Assert.Equal("UTF8", form.DetectEncoding(Encoding.ASCII.GetBytes("x+y=5")))
             Assert.Equal("UTF8", form.DetectEncoding(New UTF8Encoding(False).GetBytes("日本語の文章です。")))
         End Using
     End Sub
@@ -32,11 +33,13 @@ Public Class RuleTests
         End Using
     End Sub
 
-    ' Stopwatch; time limit with the text finished early; time limit reached (whole minutes only).
+    ' Stopwatch; time limit with the text finished early; time limit reached (whole minutes only);
+    ' time limit cancelled before its first whole minute (exact time).
     <Theory>
     <InlineData(True, False, 10, 90500, 150, "計測時間：01分30秒500ミリ秒", "99.45", "1.66")>
     <InlineData(False, True, 10, 300000, 300, "計測時間：05分00秒000ミリ秒", "60", "1")>
     <InlineData(False, False, 1, 60250, 90, "計測時間：01分", "90", "1.5")>
+    <InlineData(False, False, 10, 30000, 90, "計測時間：00分30秒000ミリ秒", "180", "3")>
     Public Sub SummaryRatesFollowTheTimeMode(stopwatch As Boolean, finished As Boolean, limit As Integer, elapsed As Integer, typed As Integer,
                                              timeLine As String, perMinute As String, perSecond As String)
         Dim form = FormDriver.OpenTypingForm()

@@ -73,11 +73,12 @@ Public Class TypingJobTests
     Public Sub TimeDialogClampsTheMinutesAndCancelOrEscapeKeepTheSettings()
         Dim form = FormDriver.OpenTypingForm()
         Try
-            For Each entry In {"0", "75"}
-                Using New FormDriver(FormDriver.TimeLimit(entry))
+            ' A decimal such as "2." is taken as whole minutes.
+            For Each entry In {New With {.Text = "2.", .Minutes = 2}, New With {.Text = "0", .Minutes = 10}, New With {.Text = "75", .Minutes = 59}}
+                Using New FormDriver(FormDriver.TimeLimit(entry.Text))
                     form.ButtonTimerSet.PerformClick()
                 End Using
-                Assert.Equal(If(entry = "0", 10, 59), FormDriver.Settings(form).LimitMinutes)
+                Assert.Equal(entry.Minutes, FormDriver.Settings(form).LimitMinutes)
                 Assert.Equal("：時間制限モード", form.LabelTime.Text)
             Next
 
