@@ -102,7 +102,7 @@ Partial Public Class ResultForm
                                     Throw New ApplicationException("PDFの生成に失敗しました。")
 
                                 End If
-                                If SaveAsPDF(pdfDocument, .FileName, SaveFlags.FlagTwo) = False Then
+                                If SaveAsPDF(pdfDocument, .FileName, SaveFlags.NoIncremental) = False Then
                                     Throw New ApplicationException("PDFの生成に失敗しました。")
                                 End If
 
@@ -154,7 +154,7 @@ Partial Public Class ResultForm
             _writeFailed = False
             ' PDFium's file-write structure expects version 1.
             _writeInfo.Version = 1
-            _writeInfo.Handle = System.Runtime.InteropServices.Marshal.GetFunctionPointerForDelegate(_writeBlockCallback)
+            _writeInfo.WriteBlock = System.Runtime.InteropServices.Marshal.GetFunctionPointerForDelegate(_writeBlockCallback)
             ' Win32 CreateFileW with read/write access, shared read/write, CREATE_ALWAYS and
             ' normal attributes, so an existing file is truncated after the overwrite prompt.
             _writeInfo.Context = CreateFileW(fileName, &HC0000000UI, 3UI, IntPtr.Zero, 2UI, 128UI, IntPtr.Zero)

@@ -30,7 +30,7 @@ Public Class PdfiumNative
     Public Structure FileWriteInfo
 
                 Public Version As Integer
-                Public Handle As IntPtr
+                Public WriteBlock As IntPtr
                 Public Context As IntPtr
         End Structure
 
@@ -49,13 +49,10 @@ Public Delegate Function WriteBlockCallback(ByVal pThis As IntPtr, ByVal pData A
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDF_SaveAsCopy", CallingConvention:=CallingConvention.Cdecl)>
     Friend Shared Function FPDF_SaveAsCopy(document As IntPtr, <MarshalAs(UnmanagedType.Struct)> ByRef fileWrite As FileWriteInfo, <MarshalAs(UnmanagedType.I4)> flags As SaveFlags) As Boolean
     End Function
-    ''' <summary>
-    ''' FlagThree is FlagOne Or FlagTwo: &amp;H1 Or &amp;H2 = &amp;H3.
-    ''' </summary>
     Friend Enum SaveFlags As Integer
-        FlagOne = &H1
-        FlagTwo = &H2
-        FlagThree = &H3
+        Incremental = &H1
+        NoIncremental = &H2
+        RemoveSecurity = &H3
     End Enum
 
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDF_CloseDocument", CallingConvention:=CallingConvention.Cdecl)>
@@ -80,7 +77,7 @@ Public Delegate Function WriteBlockCallback(ByVal pThis As IntPtr, ByVal pData A
     ''' Call after inserting or moving objects and before saving, so the page content includes them.
     ''' </summary>
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDFPage_GenerateContent", CallingConvention:=CallingConvention.Cdecl)>
-    Friend Shared Function FPDFPage_GenerateContent(pageObject As IntPtr) As Boolean
+    Friend Shared Function FPDFPage_GenerateContent(page As IntPtr) As Boolean
     End Function
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDF_StartLoadPage", CallingConvention:=CallingConvention.Cdecl)>
     Friend Shared Function FPDF_StartLoadPage(document As IntPtr, pageIndex As Integer) As IntPtr '(FPDF_PAGE)
@@ -90,7 +87,7 @@ Public Delegate Function WriteBlockCallback(ByVal pThis As IntPtr, ByVal pData A
     ''' moves the object 100 right and 200 up.
     ''' </summary>
     <DllImport("x64\pdfium.dll", EntryPoint:="FPDFPageObj_Transform", CallingConvention:=CallingConvention.Cdecl)>
-    Friend Shared Sub FPDFPageObj_Transform(page As IntPtr, a As Double, b As Double, c As Double, d As Double, e As Double, f As Double) 'void
+    Friend Shared Sub FPDFPageObj_Transform(pageObject As IntPtr, a As Double, b As Double, c As Double, d As Double, e As Double, f As Double) 'void
     End Sub
     ''' <summary>
     ''' size must equal the byte count of data, e.g. 4096 for a 4096-byte font file.
