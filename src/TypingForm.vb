@@ -346,31 +346,31 @@ Public Class TypingForm
     'ボタンクリックでファイル選択
     Private Sub ButtonInputFile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonInputFile.Click
         Try
-            Dim pOFD1 As New OpenFileDialog
+            Dim openDialog As New OpenFileDialog
             If Me._isRunning = False Then
-                pOFD1.AddExtension = True
-                pOFD1.CheckFileExists = True
-                pOFD1.CheckPathExists = True
-                pOFD1.Filter = "テキスト ファイル|*.txt"
-                pOFD1.FilterIndex = 1
-                pOFD1.Multiselect = False
-                pOFD1.ReadOnlyChecked = True
-                pOFD1.RestoreDirectory = False
-                pOFD1.ShowHelp = False
-                pOFD1.ShowReadOnly = False
-                pOFD1.Title = "入力テキストファイル"
-                pOFD1.InitialDirectory = IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath)
+                openDialog.AddExtension = True
+                openDialog.CheckFileExists = True
+                openDialog.CheckPathExists = True
+                openDialog.Filter = "テキスト ファイル|*.txt"
+                openDialog.FilterIndex = 1
+                openDialog.Multiselect = False
+                openDialog.ReadOnlyChecked = True
+                openDialog.RestoreDirectory = False
+                openDialog.ShowHelp = False
+                openDialog.ShowReadOnly = False
+                openDialog.Title = "入力テキストファイル"
+                openDialog.InitialDirectory = IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath)
 
                 ' The dialog opens in the folder of the last file if that folder still exists,
                 ' otherwise in the executable's folder.
                 If String.IsNullOrEmpty(Me._settings.InputPath) = False Then
                     If Directory.Exists(IO.Path.GetDirectoryName(Me._settings.InputPath)) Then
-                        pOFD1.InitialDirectory = IO.Path.GetDirectoryName(Me._settings.InputPath)
+                        openDialog.InitialDirectory = IO.Path.GetDirectoryName(Me._settings.InputPath)
                     End If
                 End If
 
-                If pOFD1.ShowDialog(Me) = DialogResult.OK Then
-                    Me.LoadInputFile(pOFD1.FileName)
+                If openDialog.ShowDialog(Me) = DialogResult.OK Then
+                    Me.LoadInputFile(openDialog.FileName)
                 ElseIf String.IsNullOrEmpty(Me._settings.InputPath) Then
                     Me.ButtonInputFile.Text = "入力テキスト読込"
                     Me.ButtonInputFile.BackColor = Color.FromKnownColor(KnownColor.ActiveCaption)
@@ -378,7 +378,7 @@ Public Class TypingForm
             Else
                 MessageBox.Show("計測中は変更できません。", Application.ProductName, MessageBoxButtons.OK)
             End If
-        Catch ew As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -388,17 +388,17 @@ Public Class TypingForm
         Try
             If Me._isRunning = False Then
                 If e.Data.GetDataPresent(DataFormats.FileDrop) Then
-                    Dim ls As String() = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
-                    If ls.Length > 0 Then
+                    Dim droppedPaths As String() = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
+                    If droppedPaths.Length > 0 Then
                         '全文字数を初期化
                         Me._totalCount = 0
                         ' The first existing .txt file wins and ends the loop. Each existing
                         ' file with another extension shows a message, and paths that do not
                         ' exist are ignored.
-                        For li As Integer = 0 To ls.Length - 1
-                            If File.Exists(ls(li)) Then
-                                If Path.GetExtension(ls(li)).ToLower = ".txt" Then
-                                    Me._settings.InputPath = ls(li)
+                        For index As Integer = 0 To droppedPaths.Length - 1
+                            If File.Exists(droppedPaths(index)) Then
+                                If Path.GetExtension(droppedPaths(index)).ToLower = ".txt" Then
+                                    Me._settings.InputPath = droppedPaths(index)
                                     Me.ButtonInputFile.Text =
                                         "準備完了" & Environment.NewLine &
                                         "（" & Me.ShortenFileName(Path.GetFileName(Me._settings.InputPath)) & "）"
@@ -737,7 +737,7 @@ Public Class TypingForm
             Me._resultForm.ButtonResultSave.Focus()
 
 #End Region
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -791,7 +791,7 @@ Public Class TypingForm
                 Me._timerSetForm.TextBoxTimer.Text = Me._settings.LimitMinutes.ToString
 
             End If
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -806,7 +806,7 @@ Public Class TypingForm
                 Me._timerSetForm.RadioButtonStopwatch.Checked = True
             End If
             Me._timerSetForm.TextBoxTimer.Text = Me._settings.LimitMinutes.ToString
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
 
@@ -830,7 +830,7 @@ Public Class TypingForm
                     Me.ResetDisplay()
                 End If
             End If
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -848,7 +848,7 @@ Public Class TypingForm
             Me.IniStore.WriteValue(Application.ProductName, KeyHankaku, Me.BoolToText(Me._settings.Hankaku))
 #End Region
 
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -857,7 +857,7 @@ Public Class TypingForm
     Private Sub ButtonNameClear_Click(sender As Object, e As EventArgs) Handles ButtonNameClear.Click
         Try
             Me.TextBoxName.Text = ""
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
@@ -915,15 +915,15 @@ Public Class TypingForm
             ' StreamReader with only a path reads as UTF-8 and honours a byte order mark. This
             ' matches the check above, which lets only files detected as UTF8 reach this
             ' point.
-            Using oSR As New StreamReader(filePath)
-                content = oSR.ReadToEnd
+            Using textReader As New StreamReader(filePath)
+                content = textReader.ReadToEnd
             End Using
             ' Tabs and line breaks are removed, so the whole file becomes one continuous
             ' string. Line ends are never typed or counted.
             content = content.Replace(vbTab, "").Replace(vbCr, "").Replace(vbLf, "")
             Me._sourceText = Me.CollapseSpaces(content)
 
-        Catch ec As Exception
+        Catch ex As Exception
             Me._targetText = ""
         End Try
         ' This length becomes _totalCount. Callers treat 0 as "nothing loaded" and clear the
@@ -1098,7 +1098,7 @@ Public Class TypingForm
                 Me._skippedCount += 1
                 correctCount += 1
             End If
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
         Return correctCount
@@ -1125,7 +1125,7 @@ Public Class TypingForm
             Me._stopwatch.Reset()
 
             Me.ResetDisplay()
-        Catch ec As Exception
+        Catch ex As Exception
 
         End Try
     End Sub
