@@ -547,7 +547,6 @@ Public Class TypingForm
             Dim resultText As String      '結果出力文字列
             Dim measured As Date '計測時間の値
             measured = Me._elapsedTime
-            measured.AddMilliseconds(0)
             ' The file hash is computed at display time from the file on disk, not from the
             ' text held in memory.
             resultText = "【結果表示】" & vbCrLf &
@@ -583,7 +582,7 @@ Public Class TypingForm
             ' character. Otherwise both summaries stop before the time and rate lines.
             If (Me._elapsedTime.Hour * 3600 + Me._elapsedTime.Minute * 60 + Me._elapsedTime.Second) > 2 AndAlso Me._typedCount > 0 Then
                 If Me._settings.UseStopwatch = True Then
-                    resultText += "計測時間：" & Me._elapsedTime.ToString("mm分ss秒fffミリ秒").ToString() & vbCrLf
+                    resultText += "計測時間：" & Me._elapsedTime.ToString("mm分ss秒fffミリ秒") & vbCrLf
                     ' Rate is (typed minus skipped) divided by elapsed seconds including
                     ' milliseconds, rounded to two places. Example: 150 characters in
                     ' 01:30.500 gives 150/90.5 = 1.657, shown as 99.45 per minute and 1.66 per
@@ -591,12 +590,12 @@ Public Class TypingForm
                     resultText += "文字／分：" &
                        (Math.Round(((Me._typedCount - Me._skippedCount) /
                         (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
-                         measured.Millisecond / 1000)) * 60 * 100) / 100).ToString() &
+                         measured.Millisecond / MillisecondUnit)) * 60 * 100) / 100).ToString() &
                        vbCrLf &
                         "文字／秒：" &
                        (Math.Round(((Me._typedCount - Me._skippedCount) /
                         (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
-                         measured.Millisecond / 1000)) * 100) / 100).ToString() &
+                         measured.Millisecond / MillisecondUnit)) * 100) / 100).ToString() &
                        vbCrLf
                 Else
                     If Me._settings.UseStopwatch = False And (Me._isFinished = True Or measured.Minute = 0) Then
@@ -605,26 +604,26 @@ Public Class TypingForm
                         ' run that ends before its first whole minute, uses the exact time.
                         If (Me._elapsedTime.Hour * 60 + Me._elapsedTime.Minute) =
                             Me._settings.LimitMinutes Then
-                            resultText += "計測時間：" & Me._elapsedTime.ToString("mm分").ToString() & vbCrLf
+                            resultText += "計測時間：" & Me._elapsedTime.ToString("mm分") & vbCrLf
                             resultText += "文字／分：" &
                                (Math.Round(((Me._typedCount - Me._skippedCount) /
-                                CDbl(measured.Minute * 60)) * 60 * 100) / 100).ToString() &
+                                (measured.Minute * 60)) * 60 * 100) / 100).ToString() &
                                vbCrLf &
                                 "文字／秒：" &
                                (Math.Round(((Me._typedCount - Me._skippedCount) /
-                                CDbl(measured.Minute * 60)) * 100) / 100).ToString() &
+                                (measured.Minute * 60)) * 100) / 100).ToString() &
                                vbCrLf
                         Else
-                            resultText += "計測時間：" & Me._elapsedTime.ToString("mm分ss秒fffミリ秒").ToString() & vbCrLf
+                            resultText += "計測時間：" & Me._elapsedTime.ToString("mm分ss秒fffミリ秒") & vbCrLf
                             resultText += "文字／分：" &
                                (Math.Round(((Me._typedCount - Me._skippedCount) /
                                 (measured.Minute * 60 + measured.Second +
-                                 measured.Millisecond / 1000)) * 60 * 100) / 100).ToString() &
+                                 measured.Millisecond / MillisecondUnit)) * 60 * 100) / 100).ToString() &
                                vbCrLf &
                                 "文字／秒：" &
                                (Math.Round(((Me._typedCount - Me._skippedCount) /
                                 (measured.Minute * 60 + measured.Second +
-                                 measured.Millisecond / 1000)) * 100) / 100).ToString() &
+                                 measured.Millisecond / MillisecondUnit)) * 100) / 100).ToString() &
                                vbCrLf
                         End If
                     Else
@@ -632,14 +631,14 @@ Public Class TypingForm
                         ' run was cancelled after a whole minute, uses whole minutes. Example:
                         ' limit 10 and 600 characters gives 600/600 = 60.00 per minute and 1.00
                         ' per second. Seconds past the last whole minute are dropped.
-                        resultText += "計測時間：" & Me._elapsedTime.ToString("mm分").ToString() & vbCrLf
+                        resultText += "計測時間：" & Me._elapsedTime.ToString("mm分") & vbCrLf
                         resultText += "文字／分：" &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
-                            CDbl(measured.Minute * 60)) * 60 * 100) / 100).ToString() &
+                            (measured.Minute * 60)) * 60 * 100) / 100).ToString() &
                            vbCrLf &
                             "文字／秒：" &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
-                            CDbl(measured.Minute * 60)) * 100) / 100).ToString() &
+                            (measured.Minute * 60)) * 100) / 100).ToString() &
                            vbCrLf
                     End If
 
@@ -685,11 +684,11 @@ Public Class TypingForm
                     Me._resultForm._pageTexts(13) = "Characters per Minute : " &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
                             (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
-                             measured.Millisecond / 1000)) * 60 * 100) / 100).ToString()
+                             measured.Millisecond / MillisecondUnit)) * 60 * 100) / 100).ToString()
                     Me._resultForm._pageTexts(14) = "Characters per Second : " &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
                             (measured.Hour * 3600 + measured.Minute * 60 + measured.Second +
-                             measured.Millisecond / 1000)) * 100) / 100).ToString()
+                             measured.Millisecond / MillisecondUnit)) * 100) / 100).ToString()
                 Else
                     If Me._settings.UseStopwatch = False And (Me._isFinished = True Or measured.Minute = 0) Then
                         If (Me._elapsedTime.Hour * 60 + Me._elapsedTime.Minute) =
@@ -698,10 +697,10 @@ Public Class TypingForm
                                 "Measurement Time : " & Me._elapsedTime.ToString("mm") & " minutes"
                             Me._resultForm._pageTexts(13) = "Characters per Minute : " &
                                    (Math.Round(((Me._typedCount - Me._skippedCount) /
-                                    CDbl(measured.Minute * 60)) * 60 * 100) / 100).ToString()
+                                    (measured.Minute * 60)) * 60 * 100) / 100).ToString()
                             Me._resultForm._pageTexts(14) = "Characters per Second : " &
                                    (Math.Round(((Me._typedCount - Me._skippedCount) /
-                                    CDbl(measured.Minute * 60)) * 100) / 100).ToString()
+                                    (measured.Minute * 60)) * 100) / 100).ToString()
                         Else
                             Me._resultForm._pageTexts(12) =
                                 "Measurement Time : " & Me._elapsedTime.ToString("mm") & ":" &
@@ -709,21 +708,21 @@ Public Class TypingForm
                             Me._resultForm._pageTexts(13) = "Characters per Minute : " &
                                (Math.Round(((Me._typedCount - Me._skippedCount) /
                                 (measured.Minute * 60 + measured.Second +
-                                 measured.Millisecond / 1000)) * 60 * 100) / 100).ToString()
+                                 measured.Millisecond / MillisecondUnit)) * 60 * 100) / 100).ToString()
                             Me._resultForm._pageTexts(14) = "Characters per Second : " &
                                (Math.Round(((Me._typedCount - Me._skippedCount) /
                                 (measured.Minute * 60 + measured.Second +
-                                 measured.Millisecond / 1000)) * 100) / 100).ToString()
+                                 measured.Millisecond / MillisecondUnit)) * 100) / 100).ToString()
                         End If
                     Else
 
                         Me._resultForm._pageTexts(12) = "Measurement Time : " & Me._elapsedTime.ToString("mm") & " minutes"
                         Me._resultForm._pageTexts(13) = "Characters per Minute : " &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
-                            CDbl(measured.Minute * 60)) * 60 * 100) / 100).ToString()
+                            (measured.Minute * 60)) * 60 * 100) / 100).ToString()
                         Me._resultForm._pageTexts(14) = "Characters per Second : " &
                            (Math.Round(((Me._typedCount - Me._skippedCount) /
-                            CDbl(measured.Minute * 60)) * 100) / 100).ToString()
+                            (measured.Minute * 60)) * 100) / 100).ToString()
                     End If
                 End If
             Else
@@ -869,8 +868,6 @@ Public Class TypingForm
 
     Private Function ReadInputText(ByVal filePath As String) As Integer
 
-        Dim result As Integer
-
         Dim bytes() As Byte = New Byte() {}
         Dim fileStream As Stream = Nothing
         Try
@@ -880,8 +877,6 @@ Public Class TypingForm
                                                           IO.FileMode.Open,
                                                           IO.FileAccess.Read)
                 Dim reader As New BinaryReader(fileStream)
-
-                ReDim bytes(fileStream.Length - 1)
 
                 bytes = reader.ReadBytes(fileStream.Length)
 
@@ -928,8 +923,7 @@ Public Class TypingForm
         End Try
         ' This length becomes _totalCount. Callers treat 0 as "nothing loaded" and clear the
         ' input path. The early returns above leave _sourceText untouched.
-        result = Me._sourceText.Length
-        Return result
+        Return Me._sourceText.Length
     End Function
 
     'テキストの連続半角スペースおよび全角スペースをひとつにおさめる
@@ -1017,7 +1011,7 @@ Public Class TypingForm
             Me._isUpdating = True
 
             correctCount =
-                Me.CountCorrect(Me.LabelInputText.Text, Mid(Me.TextBoxInputText.Text, 1, Me.TextBoxInputText.Text.Length))
+                Me.CountCorrect(Me.LabelInputText.Text, Me.TextBoxInputText.Text)
             ' _typedCount includes skipped characters. The typed figure shown and reported is
             ' always _typedCount minus _skippedCount.
             Me._typedCount += correctCount
@@ -1214,17 +1208,17 @@ Public Class TypingForm
                                 ' to 126 drive the UTF-16 score to 0, so it is read as UTF8.
                                 ' Otherwise the highest score wins, and UTF8 wins a tie with SJIS
                                 ' or JIS, so ASCII with a "+", lower only as UTF-7, is UTF8 too.
-                                If sjis = sjis And uni = 0 And sjis = jis And sjis = utf7 And sjis = utf8 And sjis = euc Then
+                                If uni = 0 And sjis = jis And sjis = utf7 And sjis = utf8 And sjis = euc Then
                                     result = "UTF8"
-                                ElseIf sjis >= sjis And sjis >= uni And sjis >= jis And sjis >= utf7 And sjis > utf8 And sjis >= euc Then
+                                ElseIf sjis >= uni And sjis >= jis And sjis >= utf7 And sjis > utf8 And sjis >= euc Then
                                     result = "SJIS"
-                                ElseIf jis >= sjis And jis >= uni And jis >= jis And jis >= utf7 And jis > utf8 And jis >= euc Then
+                                ElseIf jis >= sjis And jis >= uni And jis >= utf7 And jis > utf8 And jis >= euc Then
                                     result = "JIS"
-                                ElseIf utf7 >= sjis And utf7 >= uni And utf7 >= jis And utf7 >= utf7 And utf7 >= utf8 And utf7 >= euc Then
+                                ElseIf utf7 >= sjis And utf7 >= uni And utf7 >= jis And utf7 >= utf8 And utf7 >= euc Then
                                     result = "UTF7"
-                                ElseIf utf8 >= sjis And utf8 >= uni And utf8 >= jis And utf8 >= utf7 And utf8 >= utf8 And utf8 >= euc Then
+                                ElseIf utf8 >= sjis And utf8 >= uni And utf8 >= jis And utf8 >= utf7 And utf8 >= euc Then
                                     result = "UTF8"
-                                ElseIf euc >= sjis And euc >= uni And euc >= jis And euc >= utf7 And euc >= utf8 And euc >= euc Then
+                                ElseIf euc >= sjis And euc >= uni And euc >= jis And euc >= utf7 And euc >= utf8 Then
                                     result = "EUC"
                                 End If
                             End If
